@@ -9,7 +9,7 @@ Module PlotFun
     'The following subroutines are adapted from DOMCOLOR.BAS, which was written in QBasic.  Please see that file
     'for details.
 
-    Private Const Pi As Double = 3.14159265358979
+    Public Const Pi As Double = 3.14159265358979
 
     ''' <summary>
     ''' Same as Phase in NewParse without the [0, 2 pi) step. The shift into [PhaseLow, PhaseHigh)

@@ -22,7 +22,7 @@ Public Class fPlotform
         ' The argument window spans one full turn from the chosen base, e.g. -pi to pi.
         PhaseHigh = PhaseLow + 2 * pi
         ParseFine = Parse(txtHeight.Text)
-        Evaluate(0, 0, YRange, dArg)
+        Evaluate(0, 0, PicHeight, dArg)
         ParseFine = Parse(txtCenter.Text)
         Evaluate(0, 0, Xref, Yref)
         ' The constant fields are each evaluated at 0 first, and the function is parsed last, so
@@ -33,7 +33,7 @@ Public Class fPlotform
         iYmax = HiddenGraph.Height
         ' Pixels are square and the scale comes from the height alone. With height 10 and 400
         ' rows, each pixel is 0.025, so an 800-wide image spans 20 units.
-        Dx = YRange / iYmax
+        Dx = PicHeight / iYmax
         Dy = Dx
         ' Yhigh is the top edge and Xlow the left edge. Centre 0 and height 10 on a 400 x 400
         ' image give Yhigh 5 and Xlow -5.
