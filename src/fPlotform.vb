@@ -25,6 +25,7 @@ Public Class fPlotform
         Evaluate(0, 0, PicHeight, dArg)
         ParseFine = Parse(txtCenter.Text)
         Evaluate(0, 0, Xref, Yref)
+        CZr = Xref : CZi = Yref
         ' The constant fields are each evaluated at 0 first, and the function is parsed last, so
         ' the Evaluate calls in the loop work on the function.
         ParseFine = Parse(txtFunction.Text)
