@@ -396,7 +396,7 @@ Module NewParse
             End If
         Loop
         ' Par above zero here means an opener was never closed.
-        If Par Then
+        If Par > 0 Then
             ShowError("Unbalanced parentheses")
         End If
         Return PlotAbort
