@@ -287,18 +287,30 @@ Module NewParse
     ''' </summary>
     Public Function Parse(ByVal FunctionString As String) As Boolean  'model from REVERSPN.BAS, presented in QBasic
         Dim Instring2 As String, ThisChar2 As Integer, ThisChar3 As Integer, tempstring As String, tokenll As Integer, _
-            stack(50) As Integer, stackindx As Integer, Par As Integer
+            stack(50) As Integer, stackindx As Integer, Par As Integer, Mantissa As Integer, ExpEnd As Integer
         On Error Resume Next
         Instring = UCase(FunctionString)
         LastChar = Len(Instring)
         ThisChar2 = 1
-        ' Every E that does not begin "EXP(" becomes "*10^", so "2E-3" reads as 2*10^-3. None of
-        ' the other names holds an E. Searching again from ThisChar3 + 1 steps over the inserted
-        ' text.
+        ' Every E that does not begin "EXP(" becomes "*10^", so "2E-3" reads as 2*10^-3. After
+        ' digits the number is bracketed, "(2*10^-3)", so "1/2E-3" divides by the whole number.
+        ' None of the other names holds an E. Searching again from ThisChar3 + 1 steps over the
+        ' inserted text.
         ThisChar3 = InStr(ThisChar2, Instring, "E")
         Do While ThisChar3 <> 0  'convert occurences of e to 10^
             If Mid(Instring, ThisChar3, 4) <> "EXP(" Then
+                Mantissa = ThisChar3
+                Do While Mantissa > 1 AndAlso InStr(".0123456789", Mid(Instring, Mantissa - 1, 1)) > 0
+                    Mantissa -= 1
+                Loop
+                ExpEnd = ThisChar3 + 1
+                If Mid(Instring, ExpEnd, 1) = "-" Or Mid(Instring, ExpEnd, 1) = "+" Then ExpEnd += 1
+                Do While ExpEnd <= LastChar AndAlso InStr(".0123456789", Mid(Instring, ExpEnd, 1)) > 0
+                    ExpEnd += 1
+                Loop
                 tempstring = Left(Instring, ThisChar3 - 1) + "*10^" + Right(Instring, LastChar - ThisChar3)
+                If Mantissa < ThisChar3 Then tempstring = Left(Instring, Mantissa - 1) + "(" + Mid(Instring, Mantissa, ThisChar3 - Mantissa) _
+                    + "*10^" + Mid(Instring, ThisChar3 + 1, ExpEnd - ThisChar3 - 1) + ")" + Mid(Instring, ExpEnd)
                 Instring = tempstring
                 LastChar = Len(Instring)
             End If
@@ -398,6 +410,10 @@ Module NewParse
         ' Par above zero here means an opener was never closed.
         If Par > 0 Then
             ShowError("Unbalanced parentheses")
+        End If
+        ' Past 80 tokens or 30 constants the writes to rpStack and Cr/Ci were lost.
+        If rpIndx > UBound(rpStack) Or cIndx > UBound(Cr) Then
+            ShowError("Expression too long")
         End If
         Return PlotAbort
     End Function
