@@ -55,6 +55,7 @@ Public Class fPlotform
                 Colorat = GetColor(TheMod, TheArg)
                 MyPen = New Pen(Colorat, 1)
                 MyGraphics.DrawLine(MyPen, ja, jb, ja + 1, jb)
+                MyPen.Dispose()
             Next
         Next
         MyGraphics.Dispose()
@@ -152,9 +153,10 @@ Public Class fPlotform
         ' does not pan.
         If Math.Abs(XDrag2 - XDrag1) + Math.Abs(YDrag2 - YDrag1) > 3 Then
             ' Subtracting the drag moves the centre opposite to the mouse, so the picture follows
-            ' the pointer. The extra decimals keep the centre from drifting over repeated drags.
-            CZr = CZr + Dx * (XDrag1 - XDrag2)
-            CZi = CZi - Dy * (YDrag1 - YDrag2)
+            ' the pointer. The squeeze factor turns displayed pixels into bitmap pixels, as in
+            ' picGraph_MouseMove. The extra decimals keep the centre from drifting over repeated drags.
+            CZr = CZr + Dx * (XDrag1 - XDrag2) * ImageSqueezeFactor
+            CZi = CZi - Dy * (YDrag1 - YDrag2) * ImageSqueezeFactor
             Dim pa As String
             pa = ""
             If PolarCoordinates = True Then
@@ -177,33 +179,36 @@ Public Class fPlotform
             Dim LineOn, Left, Right As String
             Dim iSpot As Integer
             Dim LoadFile As New System.IO.StreamReader(ofdLoadFunction.FileName)
-            LineOn = LoadFile.ReadLine()
-            ' Files whose first line is not fPlot are ignored. Each line splits at its first "=",
-            ' so a function may itself contain "=". Unknown keys are skipped.
-            If LineOn = "fPlot" Then
+            Try
                 LineOn = LoadFile.ReadLine()
-                Do Until LineOn Is Nothing
-                    iSpot = InStr(LineOn, "=")
-                    Left = Microsoft.VisualBasic.Left(LineOn, iSpot - 1)
-                    Right = Microsoft.VisualBasic.Right(LineOn, Len(LineOn) - iSpot)
-                    Select Case Left
-                        Case "Function" : txtFunction.Text = Right
-                        Case "Center" : txtCenter.Text = Right
-                        Case "Height" : txtHeight.Text = Right
-                        Case "Phase Base" : txtPhaseLow.Text = Right
-                        ' Each size key applies the size at once, so after Image Width the height
-                        ' box keeps its earlier value until the Image Height line arrives.
-                        Case "Image Width" : txtPicWidth.Text = Right
-                            btnCustomSize.PerformClick()
-                        Case "Image Height" : txtPicHeight.Text = Right
-                            btnCustomSize.PerformClick()
-                    End Select
+                ' Files whose first line is not fPlot are ignored. Each line splits at its first "=",
+                ' so a function may itself contain "=". Unknown keys and lines without "=" are skipped.
+                If LineOn = "fPlot" Then
                     LineOn = LoadFile.ReadLine()
-                Loop
-                mnuPlot.PerformClick()
-            End If
-            LoadFile.Close()
-            LoadFile.Dispose()
+                    Do Until LineOn Is Nothing
+                        iSpot = InStr(LineOn, "=")
+                        Left = Microsoft.VisualBasic.Left(LineOn, Math.Max(iSpot - 1, 0))
+                        Right = Microsoft.VisualBasic.Right(LineOn, Len(LineOn) - iSpot)
+                        Select Case Left
+                            Case "Function" : txtFunction.Text = Right
+                            Case "Center" : txtCenter.Text = Right
+                            Case "Height" : txtHeight.Text = Right
+                            Case "Phase Base" : txtPhaseLow.Text = Right
+                            ' Each size key applies the size at once, so after Image Width the height
+                            ' box keeps its earlier value until the Image Height line arrives.
+                            Case "Image Width" : txtPicWidth.Text = Right
+                                btnCustomSize.PerformClick()
+                            Case "Image Height" : txtPicHeight.Text = Right
+                                btnCustomSize.PerformClick()
+                        End Select
+                        LineOn = LoadFile.ReadLine()
+                    Loop
+                    mnuPlot.PerformClick()
+                End If
+            Finally
+                LoadFile.Close()
+                LoadFile.Dispose()
+            End Try
         End If
     End Sub
     Private Sub mnuSave_Click(sender As Object, e As EventArgs) Handles mnuSave.Click
@@ -227,7 +232,7 @@ Public Class fPlotform
             MySave.WriteLine("Image Height=" + txtPicHeight.Text)
             MySave.Close()
             MySave.Dispose()
-            HiddenGraph.Save(ExtensionLess + ".bmp")
+            HiddenGraph.Save(ExtensionLess + ".bmp", Imaging.ImageFormat.Bmp)
         End If
     End Sub
     Private Sub mnuExit_Click(sender As Object, e As EventArgs) Handles mnuExit.Click

@@ -106,7 +106,7 @@ Public Class JobTests
     Sub OpenFillsTheBoxesSetsTheSizeAndPlots()
         Directory.CreateDirectory(Folder)
         Dim Good = Path.Combine(Folder, "good.fpf"), Other = Path.Combine(Folder, "other.fpf")
-        File.WriteAllLines(Good, {"fPlot", "Function=Z*Z", "Center=1+I", "Height=4", "Phase Base=0", "Image Width=60", "Image Height=30"})
+        File.WriteAllLines(Good, {"fPlot", "Function=Z*Z", "Center=1+I", "Height=4", "Phase Base=0", "Image Width=60", "Image Height=30", ""})
         File.WriteAllLines(Other, {"Other", "Function=Z"})
         Using f = Sized("40", "40")
             f.ofdLoadFunction.FileName = Good
