@@ -30,8 +30,7 @@ Public Class RuleTests
     <InlineData("2Z", 6, 2)>
     <InlineData("3(Z+1)", 12, 3)>
     <InlineData("ZI", -1, 3)>
-    <InlineData("2E-3", 0.002, 0)>
-    <InlineData("1/2E1", 0.05, 0)>
+    <InlineData("1/2E-3", 500, 0)>
     <InlineData("2.5I", 0, 2.5)>
     <InlineData("2PI", 6.28318530717958, 0)>
     <InlineData("Z/(1+2I)", 1, -1)>
