@@ -107,7 +107,7 @@ Module NewParse
             Case "P"
                 If Mid(Instring, ThisChar, 2) = "PI" Then
                     If OperandExpected Then
-                        ThisConstr = 3.14159265358979  'PI
+                        ThisConstr = Pi
                         ThisConsti = 0
                         GetNextToken = -1
                         OperandExpected = False
@@ -428,24 +428,24 @@ Module NewParse
         On Error Resume Next
         If X = 0 Then
             If y > 0 Then
-                Phase = 3.14159265358979 / 2
+                Phase = Pi / 2
             Else
-                Phase = -3.14159265358979 / 2
+                Phase = -Pi / 2
             End If
         Else
             Phase = Atan(y / X)
         End If
         If X < 0 Then
-            Phase += 3.14159265358979
+            Phase += Pi
         End If
         If Phase < 0 Then
-            Phase += 2 * 3.14159265358979
+            Phase += 2 * Pi
         End If
         Do While Phase < PhaseLow
-            Phase += 2 * 3.14159265358979
+            Phase += 2 * Pi
         Loop
         Do While Phase >= PhaseHigh
-            Phase -= 2 * 3.14159265358979
+            Phase -= 2 * Pi
         Loop
     End Function
 

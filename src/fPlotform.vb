@@ -20,7 +20,7 @@ Public Class fPlotform
         ParseFine = Parse(txtPhaseLow.Text)
         Evaluate(0, 0, PhaseLow, dArg)
         ' The argument window spans one full turn from the chosen base, e.g. -pi to pi.
-        PhaseHigh = PhaseLow + 2 * pi
+        PhaseHigh = PhaseLow + 2 * Pi
         ParseFine = Parse(txtHeight.Text)
         Evaluate(0, 0, PicHeight, dArg)
         ParseFine = Parse(txtCenter.Text)
