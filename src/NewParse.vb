@@ -57,7 +57,7 @@ Module NewParse
             Case ".", "0", "1", "2", "3", "4", "5", "6", "7", "8", "9"
                 If OperandExpected Then
                     Dim [Decimal] As Integer = 0, Position As Integer = 0, fractional As Double = 0, _
-                    UpperI As Integer = 0, Char1 As String = Mid(Instring, ThisChar, 1)
+                    Char1 As String = Mid(Instring, ThisChar, 1)
                     Dim ThisChar2 As Integer = ThisChar
                     ' Digits are gathered as one integer while Position counts those after the
                     ' point. "3.25" gives 325 with Position 2, then 3.25. A second point is
@@ -286,7 +286,7 @@ Module NewParse
     ''' False.
     ''' </summary>
     Public Function Parse(ByVal FunctionString As String) As Boolean  'model from REVERSPN.BAS, presented in QBasic
-        Dim Instring2 As String, ThisChar2 As Integer, ThisChar3 As Integer, tempstring As String, tokenll As Integer, _
+        Dim ThisChar2 As Integer, ThisChar3 As Integer, tempstring As String, token As Integer, _
             stack(50) As Integer, stackindx As Integer, Par As Integer, Mantissa As Integer, ExpEnd As Integer
         On Error Resume Next
         Instring = UCase(FunctionString)
@@ -325,24 +325,24 @@ Module NewParse
         stackindx = 0
         Par = 0
         Do While ThisChar <= LastChar And Not PlotAbort
-            tokenll = GetNextToken()
+            token = GetNextToken()
             ' A constant goes into the next Cr/Ci slot and its token becomes -cIndx. Evaluate
             ' reads any token <= 0 as Cr(-token), so slot 0 is Z.
-            If tokenll = -1 Then  '-1 signals confts and vars
+            If token = -1 Then  '-1 signals confts and vars
                 cIndx += 1
                 Cr(cIndx) = ThisConstr
                 Ci(cIndx) = ThisConsti
-                tokenll = -cIndx
+                token = -cIndx
             End If
-            If tokenll > 0 Then   '=0 signals variable, all other negative #s reserved for future constants and variables
+            If token > 0 Then   '=0 signals variable, all other negative #s reserved for future constants and variables
                 If stackindx = 0 Then
                     stackindx += 1
-                    stack(stackindx) = tokenll
+                    stack(stackindx) = token
                 Else
                     ' Pop while the stacked operator outranks the incoming one. Binary + - * /
                     ' rank higher on the stack than when arriving, so equal ones group left to
                     ' right. ^ ranks lower on the stack, so "2^3^2" is 2^(3^2).
-                    Do While stackindx > 0 And Priority1(stack(stackindx)) > Priority2(tokenll) 'Priority rule 2
+                    Do While stackindx > 0 And Priority1(stack(stackindx)) > Priority2(token) 'Priority rule 2
                         ' A ")" on the stack is resolved together with the opener below it. The
                         ' pair is removed and the opener is sent to output, where a plain "(" (9)
                         ' is then dropped but a function code stays to act on the result.
@@ -369,13 +369,13 @@ Module NewParse
                         End If
                     Loop
                     stackindx += 1
-                    stack(stackindx) = tokenll
+                    stack(stackindx) = token
                 End If
                 ' Par counts open minus closed brackets. Function tokens count as openers because
                 ' they include their "(".
-                If Priority1(tokenll) = 0 Then
+                If Priority1(token) = 0 Then
                     Par += 1
-                ElseIf tokenll = 8 Then
+                ElseIf token = 8 Then
                     Par -= 1
                 End If
                 If Par < 0 Then
@@ -384,7 +384,7 @@ Module NewParse
                 End If
             Else
                 rpIndx += 1
-                rpStack(rpIndx) = tokenll
+                rpStack(rpIndx) = token
             End If
         Loop
         ' Flush the remaining operators at the end of input, using the same ")" rule.
