@@ -66,6 +66,7 @@ Public Class RuleTests
     <InlineData("Z+Q", "Z+Q")>
     <InlineData("3(Z+1", "3(Z+1")>
     <InlineData("(Z))", "(Z))")>
+    <InlineData("Z+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1", "Z+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1+1")>
     Sub BadEntriesAreReported(Text As String, UpToArrow As String)
         Dim Failed As Boolean
         Assert.Equal(1, Answered(Sub() Failed = Parse(Text)))
